@@ -81,9 +81,9 @@ Public Class Tetris
 					Case Keys.Down, Keys.NumPad2
 						TetrisGame.Move(Graphics.Shape.ShapeMove.Down)
 					Case Keys.A
-						TetrisGame.Rotate(Graphics.Shape.ShapeRotate.left)
+						TetrisGame.Rotate(Graphics.Shape.ShapeRotate.CounterClockWise)
 					Case Keys.S
-						TetrisGame.Rotate(Graphics.Shape.ShapeRotate.Right)
+						TetrisGame.Rotate(Graphics.Shape.ShapeRotate.ClockWise)
 					Case Keys.P
 						TetrisGame.Pause = Not TetrisGame.Pause
 				End Select
