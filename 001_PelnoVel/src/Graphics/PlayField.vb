@@ -67,11 +67,9 @@ Public Class PlayField
         Next
 
         'Lines are before not filled fill lines for full play...
-        If nr > 0 Then
-            For li2 = nr To mHeight - 1
-                lines.Insert(li2, New Line(mX, mY + (((mHeight - 1) - li2) * mBlockSize), mBlockSize, mWidth))
-            Next
-        End If
+        For li2 = nr To mHeight - 1
+            lines.Insert(li2, New Line(mX, mY + (((mHeight - 1) - li2) * mBlockSize), mBlockSize, mWidth))
+        Next
 
         'the lines get new position... the next time there are lines removed
         mLines = lines
