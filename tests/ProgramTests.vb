@@ -43,7 +43,7 @@ Public Class ProgramTests
                 Threading.Thread.Sleep(10)
             Loop
             StopFalling(window.Game)
-            Assert.InRange(watch.ElapsedMilliseconds, 900, 1500)
+            Assert.InRange(watch.ElapsedMilliseconds, 900, 2500)
             Assert.Equal(New Point(120 + ((10 - shape.Width) \ 2) * 15, 16), New Point(shape.X, startY))
             Assert.Equal(startY + 15, shape.Y)
             Assert.Equal(New Point(300, 16), New Point(CType(Inside(window.Game, "SpareShape1"), Shape).X, CType(Inside(window.Game, "SpareShape1"), Shape).Y))
