@@ -38,12 +38,16 @@ Public Class ProgramTests
             window.Choose(0, 0)
             Dim shape As Shape = window.Falling
             Dim startY As Integer = shape.Y
+            Dim tickThread As Integer
+            AddHandler window.Game.Redraw, Sub(region) tickThread = Threading.Thread.CurrentThread.ManagedThreadId
             Dim watch As Stopwatch = Stopwatch.StartNew()
             Do While shape.Y = startY AndAlso watch.ElapsedMilliseconds < 3000
-                Threading.Thread.Sleep(10)
+                Pump(10)
             Loop
             StopFalling(window.Game)
             Assert.InRange(watch.ElapsedMilliseconds, 900, 2500)
+            ' The tick moves the shape on the window's own thread, never beside its keys.
+            Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, tickThread)
             Assert.Equal(New Point(120 + ((10 - shape.Width) \ 2) * 15, 16), New Point(shape.X, startY))
             Assert.Equal(startY + 15, shape.Y)
             Assert.Equal(New Point(300, 16), New Point(CType(Inside(window.Game, "SpareShape1"), Shape).X, CType(Inside(window.Game, "SpareShape1"), Shape).Y))
@@ -104,11 +108,11 @@ Public Class ProgramTests
             Dim shape As Shape = window.Falling
             Dim at As New Point(shape.X, shape.Y)
             window.Press(Keys.Left, Keys.S)
-            Threading.Thread.Sleep(300)
+            Pump(300)
             Assert.Equal(at, New Point(shape.X, shape.Y))
             Assert.Equal(Shape.ShapeRotateStep.Step1, shape.RotatingStep)
             window.Press(Keys.P, Keys.Left)
-            Threading.Thread.Sleep(200)
+            Pump(200)
             Assert.Equal(at.X - 15, shape.X)
             Assert.True(shape.Y > at.Y)
         End Using

@@ -19,6 +19,14 @@ Module Reach
         CType(Inside(area, "FallTimer"), Timers.Timer).Stop()
     End Sub
 
+    Sub Pump(ByVal milliseconds As Integer)
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        Do While watch.ElapsedMilliseconds < milliseconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+    End Sub
+
     Function Blok(ByVal x As Integer, ByVal y As Integer) As Shape
         Blok = New Shape(Shape.ShapeType.Blok, 10)
         Blok.SetPos(x, y)

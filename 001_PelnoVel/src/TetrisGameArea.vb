@@ -27,6 +27,7 @@ Public Class TetrisGameArea
     Private SpareShape2 As Shape 'Spare shape object to see what comes after next
     Private FallTimer As New Timers.Timer 'Timer to make things fall...
     Private IsGameOver As Boolean 'Indicates if the game is finished
+    Private UIContext As Threading.SynchronizationContext = Threading.SynchronizationContext.Current 'Thread that made the area
 
 #End Region
 
@@ -39,8 +40,8 @@ Public Class TetrisGameArea
         mWidth = widthBlocks     'Get width of playing field
         mHeight = heightBlocks   'Get height of playing field
 
-        ' Elapsed fires on a thread-pool thread because no SynchronizingObject is set, so Move and
-        ' Redraw can run off the host's UI thread.
+        ' Elapsed fires on a thread-pool thread; Timer_Tick hands the move to the thread that made
+        ' the area, so the fall never runs beside the host's keys and painting.
         AddHandler FallTimer.Elapsed, AddressOf Timer_Tick 'Init timer for moving bricks down.
         ' Enabled followed by Stop leaves the timer stopped until Start is called.
         FallTimer.Enabled = True
@@ -58,7 +59,7 @@ Public Class TetrisGameArea
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
         ' The timer keeps running while paused, and each tick just returns.
         If mPause Then Exit Sub 'Dont fall if paused..
-        Move(Shape.ShapeMove.Down) 'Make shape go down...
+        If UIContext Is Nothing Then Move(Shape.ShapeMove.Down) Else UIContext.Post(Sub(state) Move(Shape.ShapeMove.Down), Nothing) 'Make shape go down...
 
     End Sub
 
