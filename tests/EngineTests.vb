@@ -4,7 +4,7 @@ Public Class EngineTests
         Dim area As New TetrisGameArea(0, 0, 10, 10, 20)
         Dim field As PlayField = Inside(area, "Field")
         field.AddShape(Blok(0, 180))
-        For clear As Integer = 1 To 5
+        For clear As Integer = 1 To 8
             field.AddShape(Blok(0, 160))
             For x As Integer = 20 To 80 Step 20
                 field.AddShape(Blok(x, 180))
@@ -14,8 +14,22 @@ Public Class EngineTests
             Assert.True(field.Validate(Blok(20, 180)))
             Assert.Equal(2 * clear, area.LinesCleared)
             Assert.Equal(40 * clear, area.Score)
-            Assert.Equal(If(clear < 5, 1, 2), area.Level)
+            ' The eighth clear passes 15 lines (14 to 16) and still raises the level.
+            Assert.Equal(If(clear < 5, 1, If(clear < 8, 2, 3)), area.Level)
         Next
+
+        ' The clear that finishes level 10 ends the game and starts no next shape.
+        Dim overs As Integer
+        AddHandler area.GameOver, Sub() overs += 1
+        area.Level = 10
+        FieldOf(area, "mLinesCleared").SetValue(area, 54)
+        For x As Integer = 20 To 60 Step 20
+            field.AddShape(Blok(x, 180))
+        Next
+        FieldOf(area, "MainShape").SetValue(area, Blok(80, 180))
+        area.Move(Shape.ShapeMove.Down)
+        Assert.Equal(1, overs)
+        Assert.Equal(11, area.Level)
     End Sub
 
     <Fact> Sub ClearingEveryRowLeavesAnEmptyFieldToPlayOn()

@@ -70,10 +70,10 @@ Public Class TetrisGameArea
     Private Sub Field_UpdateLinesCleared(ByVal count As System.Int32)
         mLinesCleared += count                      'Add lines to remove to the total
         Dim intNextLevel As Integer = 5 + mLevel * 5 'The next level if reached when this number of lines minus 1 is removed...
-        ' Level rises only when the total lands exactly on a multiple of 5 + 5 * level. At level 1
-        ' that is 10 lines, and a clear that jumps from 9 to 11 skips the rise.
+        ' Level rises when the clear reaches or passes a multiple of 5 + 5 * level. At level 1
+        ' that is 10 lines, also when a clear jumps from 9 to 11.
         Dim intLineCount As Integer = (mLinesCleared - ((mLinesCleared \ intNextLevel) * intNextLevel))
-        If intLineCount Mod intNextLevel = 0 Then
+        If intLineCount < count Then
             mLevel += 1 'Increase level...
         End If
 
@@ -254,8 +254,8 @@ Public Class TetrisGameArea
                 ' One point per block, which is 4 for every shape defined in Shape.
                 mScore += (MainShape.Count) 'Update score
                 ' AddShape runs first, so a level reached by this landing sets the interval Start
-                ' gives the next shape.
-                Start()
+                ' gives the next shape; a landing that ends the game starts none.
+                If Not IsGameOver Then Start()
             End If
         End If
 
