@@ -81,11 +81,11 @@ Public Class HighScore
   Private Sub Load()
     ' With no file the list stays empty.
     If IO.File.Exists(HighScoreFile) Then
-      Dim fs As New IO.FileStream(HighScoreFile, IO.FileMode.Open)
-      Dim bf As New BinaryFormatter
-      bf.Binder = New ScoreBinder
-      Scores = DirectCast(bf.Deserialize(fs), ArrayList)
-      fs.Close()
+      Using fs As New IO.FileStream(HighScoreFile, IO.FileMode.Open)
+        Dim bf As New BinaryFormatter
+        bf.Binder = New ScoreBinder
+        Scores = DirectCast(bf.Deserialize(fs), ArrayList)
+      End Using
     End If
   End Sub
   Public Function Add(ByVal name As String, ByVal score As Integer, ByVal lines As Integer, ByVal level As Integer) As Integer

@@ -120,7 +120,7 @@ Public Class TetrisGameArea
         Dim intRandom As Integer
         Dim enumType As Shape.ShapeType
 
-        Dim rndGenerator As New Random(DateTime.Now.Millisecond)
+        Static rndGenerator As New Random(DateTime.Now.Millisecond)
 
         'Create a spare shape if this is empty (first time)
         If SpareShape2 Is Nothing Then

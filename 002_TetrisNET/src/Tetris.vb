@@ -61,6 +61,7 @@ Public Class Tetris
 		' The score is saved only after the name dialog closes.
 		hs.Add(n.PlayerName, TetrisGame.Score, TetrisGame.LinesCleared, TetrisGame.Level)
 		hs.Save()
+		n.Dispose()
 
 		MenuItem1.Enabled = True
 		MenuItem3.Enabled = True
@@ -177,6 +178,7 @@ Public Class Tetris
 		h.Score = hs
 
 		h.ShowDialog()
+		h.Dispose()
 	End Sub
 
 #End Region

@@ -114,7 +114,7 @@ Public Class PlayField
 
     Public Sub Draw(ByRef graph As System.Drawing.Graphics)
 
-        graph.DrawRectangle(New Pen(Color.Gray), mX, mY, mWidth * mBlockSize, mHeight * mBlockSize)
+        graph.DrawRectangle(Pens.Gray, mX, mY, mWidth * mBlockSize, mHeight * mBlockSize)
         Dim fieldLine As Line
         For i As Integer = 0 To mLines.Count - 1
             fieldLine = mLines.Item(i)
