@@ -1,5 +1,6 @@
 ''' <summary>
-''' What the tests need to reach: private state of the game, shapes to lay, and modal dialogs.
+''' What the tests need to reach: private state of the game, shapes to lay, modal dialogs, and the
+''' window's messages, which carry the fall ticks.
 ''' </summary>
 Module Reach
 
