@@ -7,10 +7,10 @@ Public Class Line
 
 #Region "Variables"
 
-    Private mLines As BlockCollection 'Holds all blocks
+    Private mBlocks As BlockCollection 'Holds all blocks
     Private mX As Integer 'X position
     Private mY As Integer 'Y position
-    Private mLinesize As Integer 'The size of each block
+    Private mBlockSize As Integer 'The size of each block
     Private mCount As Integer 'The number of blocks in a full row
     ''' <summary>
     ''' A new row is Empty, the first enum value.
@@ -28,10 +28,10 @@ Public Class Line
 #Region "New"
 
     Public Sub New(ByVal x As Integer, ByVal y As Integer, ByVal blockSize As Integer, ByVal blockCount As Integer)
-        mLines = New BlockCollection
+        mBlocks = New BlockCollection
         mX = x
         mY = y
-        mLinesize = blockSize
+        mBlockSize = blockSize
         mCount = blockCount
     End Sub
 
@@ -45,10 +45,10 @@ Public Class Line
 
     Public Function Clone() As Line
         Dim lineBlock As Block
-        Clone = New Line(mX, mY, mLinesize, mCount)
+        Clone = New Line(mX, mY, mBlockSize, mCount)
 
-        For i As Integer = 0 To mLines.Count - 1
-            lineBlock = mLines.Item(i)
+        For i As Integer = 0 To mBlocks.Count - 1
+            lineBlock = mBlocks.Item(i)
             If Not (lineBlock Is Nothing) Then
                 ' Insert clones again and recounts, so the copy ends with this row's status.
                 Clone.Insert(i, lineBlock.Clone)
@@ -66,30 +66,28 @@ Public Class Line
         End If
 
         'Prepare block
-        Dim mblock As Block
+        Dim newBlock As Block
         ' The block is cloned, resized and placed at its column, so column 3 with 20 pixel blocks
         ' sits at mX + 60.
-        mblock = block.Clone()
-        mblock.BlockSize = mLinesize 'resize block to correct size
-        mblock.SetPos(mX + (index * mLinesize), mY)
-        mLines.Insert(index, mblock) 'Insert block in line
+        newBlock = block.Clone()
+        newBlock.BlockSize = mBlockSize 'resize block to correct size
+        newBlock.SetPos(mX + (index * mBlockSize), mY)
+        mBlocks.Insert(index, newBlock) 'Insert block in line
 
-        Dim mblock2 As Block
-        Dim mi As Integer
+        Dim lineBlock As Block
         Dim blockcount As Integer
         'Count how many blocks are filled to make row...
-        For i As Integer = 0 To mLines.Count - 1
-            mblock2 = mLines.Item(i)
-            If Not mblock2 Is Nothing Then
+        For i As Integer = 0 To mBlocks.Count - 1
+            lineBlock = mBlocks.Item(i)
+            If Not lineBlock Is Nothing Then
                 blockcount += 1 'only count if a block is present
             End If
         Next
-        mi = blockcount
 
         'Set status so playfield can sort its lines.
-        If mi = 0 Then
+        If blockcount = 0 Then
             mStatus = StatusType.Empty 'Nothing in line
-        ElseIf mi = mCount Then
+        ElseIf blockcount = mCount Then
             mStatus = StatusType.Full 'One full line
         Else
             mStatus = StatusType.Filled 'Line contains blocks, but is not full.
@@ -104,8 +102,8 @@ Public Class Line
         Dim block As Block
 
         'Move every block to the new position
-        For i As Integer = 0 To mLines.Count - 1
-            block = mLines.Item(i)
+        For i As Integer = 0 To mBlocks.Count - 1
+            block = mBlocks.Item(i)
             If Not (block Is Nothing) Then
                 ' Each block keeps its offset from the old mX, so mX and mY are updated only after
                 ' the loop.
@@ -124,8 +122,8 @@ Public Class Line
     Public Sub Draw(ByRef graph As Drawing.Graphics)
         Dim lineBlock As Block
 
-        For i As Integer = 0 To mLines.Count - 1
-            lineBlock = mLines.Item(i) 'Get block, be carefull for the nothings...
+        For i As Integer = 0 To mBlocks.Count - 1
+            lineBlock = mBlocks.Item(i) 'Get block, be carefull for the nothings...
             If Not (lineBlock Is Nothing) Then
                 lineBlock.Draw(graph)
             End If
@@ -136,9 +134,9 @@ Public Class Line
 #End Region
 
     Public Sub Clear()
-        mLines.Clear()
-        ' 0 is Empty, which is how SortLines drops a cleared row.
-        mStatus = 0
+        mBlocks.Clear()
+        ' Empty is how SortLines drops a cleared row.
+        mStatus = StatusType.Empty
     End Sub
 #Region "Item"
 
@@ -156,7 +154,7 @@ Public Class Line
 
     Default ReadOnly Property Item(ByVal index As Integer) As Block
         Get
-            Return mLines.Item(index)
+            Return mBlocks.Item(index)
         End Get
     End Property
 
@@ -166,7 +164,7 @@ Public Class Line
 
     ReadOnly Property BlockSize() As Integer
         Get
-            Return mLinesize
+            Return mBlockSize
         End Get
     End Property
     ReadOnly Property Count() As Integer
