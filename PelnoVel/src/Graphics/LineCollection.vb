@@ -33,11 +33,11 @@ Public Class LineCollection
             ReDim Preserve mLines(mLines.Length) 'Make a preserver lines array
         End If
 
-        Dim mi As Integer = mLines.Length - 1
+        Dim index As Integer = mLines.Length - 1
 
-        mLines(mi) = line
+        mLines(index) = line
 
-        Return mi
+        Return index
 
     End Function
 

@@ -210,7 +210,7 @@ Public Class Shape
 #Region "CreateShape"
 
     Private Sub CreateShape()
-        Dim mh, mi As Integer
+        Dim row, rotation As Integer
         Dim strTemp As String
 
         ' Size comes from grid 0 only, so every grid must match it and each row must be at least
@@ -218,17 +218,17 @@ Public Class Shape
         mWidth = ShapeX(0)(0).Length
         mHeight = ShapeX(0).Count
 
-        For mi = 0 To 3 'Do for every move / rotate
-            ShapeB(mi) = New BlockCollection 'Create new blockcollection
-            For mh = 0 To mHeight - 1 'For every line...
-                strTemp = ShapeX(mi)(mh) 'Get line
+        For rotation = 0 To 3 'Do for every move / rotate
+            ShapeB(rotation) = New BlockCollection 'Create new blockcollection
+            For row = 0 To mHeight - 1 'For every line...
+                strTemp = ShapeX(rotation)(row) 'Get line
                 ' Rows of spaces add no blocks.
                 If strTemp.Trim.Length > 0 Then 'If line is not empty
-                    For mw As Integer = 0 To mWidth - 1 'For every character..
-                        If strTemp.Substring(mw, 1).ToUpper = "X" Then 'If char is x
+                    For column As Integer = 0 To mWidth - 1 'For every character..
+                        If strTemp.Substring(column, 1).ToUpper = "X" Then 'If char is x
                             ' Blocks are laid out from mX and mY, which are still 0 here. Column 2
                             ' with 20 pixel blocks starts at x 40, and SetPos shifts from there.
-                            ShapeB(mi).Add(New Block(mX + (mw * mBlockSize), mY + (mh * mBlockSize), mBlockSize, mColor)) 'Add block
+                            ShapeB(rotation).Add(New Block(mX + (column * mBlockSize), mY + (row * mBlockSize), mBlockSize, mColor)) 'Add block
                         End If
                     Next
                 End If
