@@ -119,8 +119,6 @@ Public Class Tetris
 				GameHeight = 10
 		End Select
 
-		Dim w As Integer = Me.ClientSize.Width
-
 		' OffsetX leaves room for the key list. The default 10 * 20 field with 15-pixel blocks
 		' gives 120 + 17 * 15 = 375 by 16 + 21 * 15 = 331.
 		Dim NewWidth As Integer = OffsetX + (GameWidth + 7) * GameBlockSize
@@ -130,8 +128,7 @@ Public Class Tetris
 		If NewWidth < 10 * 26 Then NewWidth = 10 * 26
 		If NewHeight < 11 * 10 + 5 Then NewHeight = 11 * 10 + 5
 
-		Dim s As New Size(NewWidth, NewHeight)
-		ClientSize = s
+		ClientSize = New Size(NewWidth, NewHeight)
 
 		' make sure window is on the center of the screen
 		Me.Left = (Screen.PrimaryScreen.WorkingArea.Width - Me.Width) \ 2

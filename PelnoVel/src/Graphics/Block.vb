@@ -17,8 +17,7 @@ Public Class Block
   End Sub
 
   Public Function Clone() As Block
-    Dim b As New Block(mX, mY, mBlockSize, mColor)
-    Return b
+    Return New Block(mX, mY, mBlockSize, mColor)
   End Function
 
   Public Sub SetPos(ByVal x As Integer, ByVal y As Integer)
